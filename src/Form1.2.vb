@@ -1,0 +1,123 @@
+Imports System.Security.Cryptography
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.IO
+Imports System.Drawing.Drawing2D
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+#Region "Buttons"
+    Private Async Sub Jouer_Click_1(sender As Object, e As EventArgs) Handles Jouer.Click
+        If Jouer.Text = lg.Jouer Then
+            If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA") Then
+                Try
+                    If My.Computer.FileSystem.FileExists(information.GameDirectory & "\Em4.exe") Then
+                        Process.Start(information.GameDirectory & "\Em4.exe", "-game -mod " & Chr(34) & "MOD LANTETRA" & Chr(34) & " ")
+                    ElseIf My.Computer.FileSystem.FileExists(information.GameDirectory & "\Em4Deluxe.exe") Then
+                        Process.Start(information.GameDirectory & "\Em4Deluxe.exe", "-game -mod " & Chr(34) & "MOD LANTETRA" & Chr(34) & " ")
+                    End If
+                    If FlatToggle3.Checked = True Then
+                        Environment.Exit(0)
+                    End If
+                Catch ex As Exception
+                End Try
+            Else
+                MessageBox.Show(lg.MB7, lg.MB7_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+        Else
+            If information.VersionClient <> information.VersionServer And information.UpdateAuto = True Then
+                Await UpdateClient()
+            End If
+        End If
+    End Sub
+
+    Private Async Sub InfoBar_Click(sender As Object, e As EventArgs) Handles InfoBar.Click
+        If InfoBar.Text = lg.IBMAJ Then
+            Await UpdateClient()
+        End If
+    End Sub
+
+    Private Async Sub FlatButton7_Click(sender As Object, e As EventArgs) Handles FlatButton7.Click
+        Try
+            If emergencyConfiguaration.Language = "fr" Then
+                MessageBox.Show(lg.MB9, lg.MB9_2, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Else
+                ClearFolder(Path.GetTempPath & "\Launcher LANTETRA\patch")
+                Dim patchPath As String = Path.GetTempPath & "\Launcher LANTETRA\patch-fr.zip"
+
+                Dim client As New WebClient
+                AddHandler client.DownloadProgressChanged, AddressOf client_ProgressChanged
+                InfoBar.Text = lg.IBPatch
+                FlatProgressBar1.Visible = True
+                FlatProgressBar1.Value = 0
+                Await client.DownloadFileTaskAsync(New Uri("http://downloads.example/telechargement/patchfr-911-em4.zip"), patchPath)
+
+                FlatProgressBar1.Visible = False
+                InfoBar.Text = lg.IBPatch2
+                Await ExtractAsync(patchPath, Path.GetTempPath & "\Launcher LANTETRA\patch")
+
+                InfoBar.Text = lg.IBPatch3
+                My.Computer.FileSystem.CopyDirectory(Path.GetTempPath & "\Launcher LANTETRA\patch\patchfr-911-em4\fr", information.GameDirectory & "\Data\Lang\fr", True)
+                InfoBar.Text = lg.IBPatch4
+
+                emergencyConfiguaration.Language = "fr"
+                Try
+                    emergencyConfiguaration.Save(information.GameDirectory & "\em4.cfg")
+                Catch ex As UnauthorizedAccessException
+                    MessageBox.Show(lg.MB6, lg.MB6_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
+
+            End If
+        Catch ex As AccessViolationException
+            MessageBox.Show(lg.MB10, lg.MB10_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    Private Async Sub FlatButton12_Click(sender As Object, e As EventArgs)
+
+        If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA Lite") = True Then
+            MessageBox.Show(lg.MB11, lg.MB11_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Else
+            FlatButton13.Enabled = False
+            Await UpdateLite()
+            FlatButton13.Enabled = True
+        End If
+    End Sub
+
+    Private Async Function UpdateLite() As Task
+        FlatTabControl1.SelectedTab = TabDebug
+        ClearFolder(Path.GetTempPath & "\Launcher LANTETRA\lite")
+        Dim litePath As String = Path.GetTempPath & "\Launcher LANTETRA\lite\MOD LANTETRA Lite.zip"
+
+        Dim client As New WebClient
+        AddHandler client.DownloadProgressChanged, AddressOf client2_ProgressChanged
+        InfoBar.Text = lg.IBLite
+        FlatProgressBar2.Visible = True
+        FlatProgressBar2.Value = 0
+        Await client.DownloadFileTaskAsync(New Uri(information.DowloadLinkLite), litePath)
+
+        If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA Lite") Then
+            InfoBar.Text = lg.IBDelete
+            Await RemoveMod(True)
+        End If
+
+        FlatProgressBar2.Visible = False
+        InfoBar.Text = lg.IBLite3
+        Await ExtractAsync(litePath, Path.GetTempPath & "\Launcher LANTETRA\lite\mod")
+
+        InfoBar.Text = lg.IBPatch3
+        My.Computer.FileSystem.CopyDirectory(Path.GetTempPath & "\Launcher LANTETRA\lite\mod", information.GameDirectory & "\Mods", True)
+        InfoBar.Text = lg.IBLite4
+        InfoBar.RectColor = Color.Green
+    End Function
+
+    Private Async Sub ButUpdate_Click(sender As Object, e As EventArgs)
+        Await Updater()
+    End Sub
+
+    Private Async Sub FlatButton17_Click(sender As Object, e As EventArgs)
+        Await UpdateListServeur()
+    End Sub
+#End Region
+End Class
