@@ -74,7 +74,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Async Sub FlatButton12_Click(sender As Object, e As EventArgs)
+    Private Async Sub FlatButton12_Click(sender As Object, e As EventArgs) Handles FlatButton12.Click
 
         If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA Lite") = True Then
             MessageBox.Show(lg.MB11, lg.MB11_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -112,12 +112,105 @@ Partial Public Class Form1
         InfoBar.RectColor = Color.Green
     End Function
 
-    Private Async Sub ButUpdate_Click(sender As Object, e As EventArgs)
+    Private Async Sub ButUpdate_Click(sender As Object, e As EventArgs) Handles ButUpdate.Click
         Await Updater()
     End Sub
 
-    Private Async Sub FlatButton17_Click(sender As Object, e As EventArgs)
+    Private Async Sub FlatButton17_Click(sender As Object, e As EventArgs) Handles FlatButton17.Click
         Await UpdateListServeur()
     End Sub
+
+    Private Async Sub FlatButton8_Click(sender As Object, e As EventArgs) Handles FlatButton8.Click
+        Await UpdateClient()
+    End Sub
+
+    Private Async Sub FlatButton9_Click(sender As Object, e As EventArgs) Handles FlatButton9.Click
+        Await RemoveMod(False)
+    End Sub
 #End Region
+
+    ''' <summary>
+    ''' Reads the server's Information file; Jouer and InfoBar offer the update when its version is
+    ''' not the installed one.
+    ''' </summary>
+    Private Async Function Updater() As Task
+        Dim serverFile As String = Path.GetTempFileName()
+        Try
+            Await New WebClient().DownloadFileTaskAsync(New Uri("http://downloads.example/launcher/Information.xml"), serverFile)
+        Catch ex As WebException
+            InfoBar.Text = lg.IBErreur
+            Return
+        End Try
+        Dim server As Information = Information.load(serverFile)
+        information.VersionServer = server.VersionServer
+        information.DowloadLink = server.DowloadLink
+        information.DowloadLinkLite = server.DowloadLinkLite
+        information.Save(InformationFile)
+        If information.VersionClient <> information.VersionServer Then
+            Jouer.Text = lg.JouerMAJ
+            InfoBar.Text = lg.IBMAJ
+        Else
+            Jouer.Text = lg.Jouer
+        End If
+    End Function
+
+    Private Async Function UpdateClient() As Task
+        ClearFolder(Path.GetTempPath & "\Launcher LANTETRA\update")
+        Dim modPath As String = Path.GetTempPath & "\Launcher LANTETRA\update\MOD LANTETRA.zip"
+
+        Dim client As New WebClient
+        AddHandler client.DownloadProgressChanged, AddressOf client_ProgressChanged
+        InfoBar.Text = lg.IBUpdate
+        FlatProgressBar1.Visible = True
+        FlatProgressBar1.Value = 0
+        Await client.DownloadFileTaskAsync(New Uri(information.DowloadLink), modPath)
+
+        If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA") Then
+            InfoBar.Text = lg.IBDelete
+            Await RemoveMod(False)
+        End If
+
+        FlatProgressBar1.Visible = False
+        InfoBar.Text = lg.IBUpdate3
+        Await ExtractAsync(modPath, Path.GetTempPath & "\Launcher LANTETRA\update\mod")
+
+        InfoBar.Text = lg.IBPatch3
+        My.Computer.FileSystem.CopyDirectory(Path.GetTempPath & "\Launcher LANTETRA\update\mod", information.GameDirectory & "\Mods", True)
+        InfoBar.Text = lg.IBUpdate4
+        InfoBar.RectColor = Color.Green
+        information.VersionClient = information.VersionServer
+        information.Save(InformationFile)
+        Jouer.Text = lg.Jouer
+    End Function
+
+    ''' <summary>
+    ''' Deletes the mod's folder, or the Lite version's when lite is True.
+    ''' </summary>
+    Private Function RemoveMod(lite As Boolean) As Task
+        Dim folder As String = information.GameDirectory & If(lite, "\Mods\MOD LANTETRA Lite", "\Mods\MOD LANTETRA")
+        Return Task.Run(Sub()
+                            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+                        End Sub)
+    End Function
+
+    Private Function ExtractAsync(zip As String, folder As String) As Task
+        Return Task.Run(Sub() ZipFile.ExtractToDirectory(zip, folder))
+    End Function
+
+    ''' <summary>
+    ''' Empties the folder, creating it when it is missing.
+    ''' </summary>
+    Private Sub ClearFolder(folder As String)
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Directory.CreateDirectory(folder)
+    End Sub
+
+    Private Sub client_ProgressChanged(sender As Object, e As DownloadProgressChangedEventArgs)
+        FlatProgressBar1.Value = e.ProgressPercentage
+    End Sub
+
+    Private Sub client2_ProgressChanged(sender As Object, e As DownloadProgressChangedEventArgs)
+        FlatProgressBar2.Value = e.ProgressPercentage
+    End Sub
+
 End Class

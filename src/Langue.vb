@@ -1,0 +1,30 @@
+''' <summary>
+''' The launcher's texts, in French.
+''' </summary>
+Public Class Langue
+    Public ReadOnly Jouer As String = "Jouer"
+    Public ReadOnly JouerMAJ As String = "Mettre à jour"
+    Public ReadOnly IBMAJ As String = "Une mise à jour est disponible : cliquez ici pour l'installer."
+    Public ReadOnly IBErreur As String = "Impossible de joindre le serveur de mises à jour."
+    Public ReadOnly IBUpdate As String = "Téléchargement du mod..."
+    Public ReadOnly IBUpdate3 As String = "Extraction du mod..."
+    Public ReadOnly IBUpdate4 As String = "Le mod est à jour."
+    Public ReadOnly IBLite As String = "Téléchargement de la version Lite..."
+    Public ReadOnly IBLite3 As String = "Extraction de la version Lite..."
+    Public ReadOnly IBLite4 As String = "La version Lite est installée."
+    Public ReadOnly IBDelete As String = "Suppression de l'ancienne version..."
+    Public ReadOnly IBPatch As String = "Téléchargement du patch français..."
+    Public ReadOnly IBPatch2 As String = "Extraction du patch français..."
+    Public ReadOnly IBPatch3 As String = "Copie des fichiers..."
+    Public ReadOnly IBPatch4 As String = "Le patch français est installé."
+    Public ReadOnly MB6 As String = "Accès refusé à em4.cfg : lancez le launcher en administrateur."
+    Public ReadOnly MB6_2 As String = "Accès refusé"
+    Public ReadOnly MB7 As String = "Le mod n'est pas installé : installez-le depuis l'onglet Maintenance."
+    Public ReadOnly MB7_2 As String = "Mod introuvable"
+    Public ReadOnly MB9 As String = "Le jeu est déjà en français."
+    Public ReadOnly MB9_2 As String = "Patch français"
+    Public ReadOnly MB10 As String = "Le patch français n'a pas pu être installé."
+    Public ReadOnly MB10_2 As String = "Erreur"
+    Public ReadOnly MB11 As String = "La version Lite est déjà installée."
+    Public ReadOnly MB11_2 As String = "Version Lite"
+End Class

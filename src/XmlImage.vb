@@ -1,0 +1,5 @@
+''' <summary>
+''' An element of Information.Images.
+''' </summary>
+Public Class XmlImage
+End Class
