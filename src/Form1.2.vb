@@ -142,6 +142,7 @@ Partial Public Class Form1
             Return
         End Try
         Dim server As Information = Information.load(serverFile)
+        File.Delete(serverFile)
         information.VersionServer = server.VersionServer
         information.DowloadLink = server.DowloadLink
         information.DowloadLinkLite = server.DowloadLinkLite
