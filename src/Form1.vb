@@ -60,8 +60,12 @@ Partial Public Class Form1
         End If
     End Sub
 
+    Private Function ParkingScript() As String
+        Return information.GameDirectory & "\Mods\MOD LANTETRA\Scripts\Game\Command\Parking.script"
+    End Function
+
     Private Sub ChangeParking(active As Boolean)
-        Dim script As String = information.GameDirectory & "\Mods\MOD LANTETRA\Scripts\Game\Command\Parking.script"
+        Dim script As String = ParkingScript()
         Dim source As String = If(active, script & ".off", script)
         If File.Exists(source) Then File.Move(source, If(active, script, script & ".off"))
     End Sub
@@ -100,7 +104,7 @@ Partial Public Class Form1
         FlatTrackBar1.Value = emergencyConfiguaration.Difficulty
         TextBoxMultiplayerName.Text = emergencyConfiguaration.PlayerName
         FlatCheckBox2.Checked = emergencyConfiguaration.Fastcopy = 0
-        FlatToggle5.Checked = File.Exists(information.GameDirectory & "\Mods\MOD LANTETRA\Scripts\Game\Command\Parking.script")
+        FlatToggle5.Checked = File.Exists(ParkingScript())
         If information.ZoomLevel = Test.Information.Zoom.Elevee Then
             RadioButton2.Checked = True
         Else
