@@ -182,6 +182,7 @@ Partial Public Class Form1
         information.VersionClient = information.VersionServer
         information.Save(InformationFile)
         Jouer.Text = lg.Jouer
+        FlatToggle5.Checked = File.Exists(ParkingScript())
     End Function
 
     ''' <summary>

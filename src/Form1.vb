@@ -148,13 +148,11 @@ Partial Public Class Form1
         SaveConfig()
     End Sub
 
-    ''' <summary>
-    ''' RadioButton1 changes whichever of the two radios is chosen.
-    ''' </summary>
-    Private Sub RadioButton1_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton1.CheckedChanged
-        information.ZoomLevel = If(RadioButton1.Checked, Test.Information.Zoom.Normal, Test.Information.Zoom.Elevee)
+    Private Sub Zoom_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton1.CheckedChanged, RadioButton2.CheckedChanged
+        If Not sender.Checked Then Return
+        information.ZoomLevel = If(sender Is RadioButton1, Test.Information.Zoom.Normal, Test.Information.Zoom.Elevee)
         information.Save(InformationFile)
-        emergencyConfiguaration.MaxCameraZ = If(RadioButton1.Checked, 1500, 3000)
+        emergencyConfiguaration.MaxCameraZ = If(sender Is RadioButton1, 1500, 3000)
         SaveConfig()
     End Sub
 
@@ -167,13 +165,13 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Liens_Click(sender As Object, e As EventArgs) Handles LienSite.Click, Forum.Click, Tuto.Click, PictureBox1.Click
-        If sender Is Forum Then
-            Process.Start("http://downloads.example/forum/")
-        ElseIf sender Is Tuto Then
-            Process.Start("http://downloads.example/tutoriel/")
-        Else
-            Process.Start("http://downloads.example/")
-        End If
+        Dim page As String = If(sender Is Forum, "http://downloads.example/forum/", If(sender Is Tuto, "http://downloads.example/tutoriel/", "http://downloads.example/"))
+        Try
+            Process.Start(page)
+        Catch ex As ComponentModel.Win32Exception
+            ' Mono on Linux cannot shell-execute an address: the desktop's opener takes it.
+            Process.Start("xdg-open", page)
+        End Try
     End Sub
 
     'Form remplace la méthode Dispose pour nettoyer la liste des composants.

@@ -119,6 +119,7 @@ Public Class LauncherTests
         WaitFor(Function() form.Jouer.Text = lg.Jouer)
         Assert.True(File.Exists(Game(form, "Mods", "MOD LANTETRA", "version.txt")))
         Assert.Equal("2.0", Information.load(form.InformationFile).VersionClient)
+        Assert.True(form.FlatToggle5.Checked)
         form.Jouer.Text = ""
         Click(form.ButUpdate)
         WaitFor(Function() form.Jouer.Text = lg.Jouer)
@@ -176,6 +177,20 @@ Public Class LauncherTests
         Assert.Equal({1280, 1024, 2, 0, 3000}, {config.Width, config.Heigth, config.Difficulty, config.Reflet, config.MaxCameraZ})
         Assert.Equal({"Testeur", "0"}, {config.PlayerName, config.Shoot})
         Assert.Equal(Information.Zoom.Elevee, Information.load(form.InformationFile).ZoomLevel)
+    End Sub
+
+    <Fact>
+    Public Sub LinksHandTheirPageToTheOpener()
+        Dim form As Form1 = Open()
+        Dim bin As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Dim opened As String = Path.Combine(bin, "opened")
+        Directory.CreateDirectory(bin)
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & opened & ".tmp"" && mv """ & opened & ".tmp"" """ & opened & """" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Click(form.Forum)
+        WaitFor(Function() File.Exists(opened))
+        Assert.Equal("http://downloads.example/forum/", File.ReadAllText(opened).Trim())
     End Sub
 
     <Fact>
