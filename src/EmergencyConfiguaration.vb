@@ -79,48 +79,46 @@ Public Class EmergencyConfiguaration
 
     Public Property MinCameraZ As Double
         Get
-            ' Double.Parse uses the current culture, so the decimal separator in the file must
-            ' match the machine's. The setter writes the number back with that same culture.
-            Return Double.Parse((From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_mincamz" Select t.Attribute("value").Value).FirstOrDefault())
+            ' The file's numbers use a dot whatever the machine's culture; the setter writes them
+            ' back the same way.
+            Return Double.Parse((From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_mincamz" Select t.Attribute("value").Value).FirstOrDefault(), CultureInfo.InvariantCulture)
         End Get
         Set(value As Double)
             Dim attr = (From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_mincamz" Select t.Attribute("value")).FirstOrDefault()
-            attr.Value = value
+            attr.Value = value.ToString(CultureInfo.InvariantCulture)
             RaisePropertyChanged("MinCameraZ")
         End Set
     End Property
 
-    Public Property MaxCameraZ As Integer
+    Public Property MaxCameraZ As Double
         Get
-            ' The parsed Double is narrowed to Integer with banker's rounding, so 2.5 reads as 2
-            ' and 3.5 reads as 4.
-            Return Double.Parse((From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_maxcamz" Select t.Attribute("value").Value).FirstOrDefault())
+            Return Double.Parse((From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_maxcamz" Select t.Attribute("value").Value).FirstOrDefault(), CultureInfo.InvariantCulture)
         End Get
-        Set(value As Integer)
+        Set(value As Double)
             Dim attr = (From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_maxcamz" Select t.Attribute("value")).FirstOrDefault()
-            attr.Value = value
+            attr.Value = value.ToString(CultureInfo.InvariantCulture)
             RaisePropertyChanged("MaxCameraZ")
         End Set
     End Property
 
     Public Property MinCampitch As Double
         Get
-            Return Double.Parse((From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_mincampitch" Select t.Attribute("value").Value).FirstOrDefault())
+            Return Double.Parse((From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_mincampitch" Select t.Attribute("value").Value).FirstOrDefault(), CultureInfo.InvariantCulture)
         End Get
         Set(value As Double)
             Dim attr = (From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_mincampitch" Select t.Attribute("value")).FirstOrDefault()
-            attr.Value = value
+            attr.Value = value.ToString(CultureInfo.InvariantCulture)
             RaisePropertyChanged("MinCampitch")
         End Set
     End Property
 
     Public Property MaxCampitch As Double
         Get
-            Return Double.Parse((From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_maxcampitch" Select t.Attribute("value").Value).FirstOrDefault())
+            Return Double.Parse((From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_maxcampitch" Select t.Attribute("value").Value).FirstOrDefault(), CultureInfo.InvariantCulture)
         End Get
         Set(value As Double)
             Dim attr = (From t In Me.Document.Descendants("var") Where t.Attribute("name").Value = "e4_maxcampitch" Select t.Attribute("value")).FirstOrDefault()
-            attr.Value = value
+            attr.Value = value.ToString(CultureInfo.InvariantCulture)
             RaisePropertyChanged("MaxCampitch")
         End Set
     End Property

@@ -21,6 +21,7 @@ Partial Public Class Form1
                         Environment.Exit(0)
                     End If
                 Catch ex As Exception
+                    MessageBox.Show(lg.MB8, lg.MB8_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             Else
                 MessageBox.Show(lg.MB7, lg.MB7_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -46,12 +47,13 @@ Partial Public Class Form1
                 ClearFolder(Path.GetTempPath & "\Launcher LANTETRA\patch")
                 Dim patchPath As String = Path.GetTempPath & "\Launcher LANTETRA\patch-fr.zip"
 
-                Dim client As New WebClient
-                AddHandler client.DownloadProgressChanged, AddressOf client_ProgressChanged
-                InfoBar.Text = lg.IBPatch
-                FlatProgressBar1.Visible = True
-                FlatProgressBar1.Value = 0
-                Await client.DownloadFileTaskAsync(New Uri("http://downloads.example/telechargement/patchfr-911-em4.zip"), patchPath)
+                Using client As New WebClient
+                    AddHandler client.DownloadProgressChanged, AddressOf client_ProgressChanged
+                    InfoBar.Text = lg.IBPatch
+                    FlatProgressBar1.Visible = True
+                    FlatProgressBar1.Value = 0
+                    Await client.DownloadFileTaskAsync(New Uri("http://downloads.example/telechargement/patchfr-911-em4.zip"), patchPath)
+                End Using
 
                 FlatProgressBar1.Visible = False
                 InfoBar.Text = lg.IBPatch2
@@ -69,7 +71,7 @@ Partial Public Class Form1
                 End Try
 
             End If
-        Catch ex As AccessViolationException
+        Catch ex As Exception
             MessageBox.Show(lg.MB10, lg.MB10_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -86,30 +88,35 @@ Partial Public Class Form1
     End Sub
 
     Private Async Function UpdateLite() As Task
-        FlatTabControl1.SelectedTab = TabDebug
-        ClearFolder(Path.GetTempPath & "\Launcher LANTETRA\lite")
-        Dim litePath As String = Path.GetTempPath & "\Launcher LANTETRA\lite\MOD LANTETRA Lite.zip"
+        Try
+            FlatTabControl1.SelectedTab = TabDebug
+            ClearFolder(Path.GetTempPath & "\Launcher LANTETRA\lite")
+            Dim litePath As String = Path.GetTempPath & "\Launcher LANTETRA\lite\MOD LANTETRA Lite.zip"
 
-        Dim client As New WebClient
-        AddHandler client.DownloadProgressChanged, AddressOf client2_ProgressChanged
-        InfoBar.Text = lg.IBLite
-        FlatProgressBar2.Visible = True
-        FlatProgressBar2.Value = 0
-        Await client.DownloadFileTaskAsync(New Uri(information.DowloadLinkLite), litePath)
+            Using client As New WebClient
+                AddHandler client.DownloadProgressChanged, AddressOf client2_ProgressChanged
+                InfoBar.Text = lg.IBLite
+                FlatProgressBar2.Visible = True
+                FlatProgressBar2.Value = 0
+                Await client.DownloadFileTaskAsync(New Uri(information.DowloadLinkLite), litePath)
+            End Using
 
-        If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA Lite") Then
-            InfoBar.Text = lg.IBDelete
-            Await RemoveMod(True)
-        End If
+            If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA Lite") Then
+                InfoBar.Text = lg.IBDelete
+                Await RemoveMod(True)
+            End If
 
-        FlatProgressBar2.Visible = False
-        InfoBar.Text = lg.IBLite3
-        Await ExtractAsync(litePath, Path.GetTempPath & "\Launcher LANTETRA\lite\mod")
+            FlatProgressBar2.Visible = False
+            InfoBar.Text = lg.IBLite3
+            Await ExtractAsync(litePath, Path.GetTempPath & "\Launcher LANTETRA\lite\mod")
 
-        InfoBar.Text = lg.IBPatch3
-        My.Computer.FileSystem.CopyDirectory(Path.GetTempPath & "\Launcher LANTETRA\lite\mod", information.GameDirectory & "\Mods", True)
-        InfoBar.Text = lg.IBLite4
-        InfoBar.RectColor = Color.Green
+            InfoBar.Text = lg.IBPatch3
+            My.Computer.FileSystem.CopyDirectory(Path.GetTempPath & "\Launcher LANTETRA\lite\mod", information.GameDirectory & "\Mods", True)
+            InfoBar.Text = lg.IBLite4
+            InfoBar.RectColor = Color.Green
+        Catch ex As Exception
+            MessageBox.Show(lg.MB12, lg.MB12_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Function
 
     Private Async Sub ButUpdate_Click(sender As Object, e As EventArgs) Handles ButUpdate.Click
@@ -136,7 +143,9 @@ Partial Public Class Form1
     Private Async Function Updater() As Task
         Dim serverFile As String = Path.GetTempFileName()
         Try
-            Await New WebClient().DownloadFileTaskAsync(New Uri("http://downloads.example/launcher/Information.xml"), serverFile)
+            Using client As New WebClient
+                Await client.DownloadFileTaskAsync(New Uri("http://downloads.example/launcher/Information.xml"), serverFile)
+            End Using
         Catch ex As WebException
             InfoBar.Text = lg.IBErreur
             Return
@@ -156,33 +165,38 @@ Partial Public Class Form1
     End Function
 
     Private Async Function UpdateClient() As Task
-        ClearFolder(Path.GetTempPath & "\Launcher LANTETRA\update")
-        Dim modPath As String = Path.GetTempPath & "\Launcher LANTETRA\update\MOD LANTETRA.zip"
+        Try
+            ClearFolder(Path.GetTempPath & "\Launcher LANTETRA\update")
+            Dim modPath As String = Path.GetTempPath & "\Launcher LANTETRA\update\MOD LANTETRA.zip"
 
-        Dim client As New WebClient
-        AddHandler client.DownloadProgressChanged, AddressOf client_ProgressChanged
-        InfoBar.Text = lg.IBUpdate
-        FlatProgressBar1.Visible = True
-        FlatProgressBar1.Value = 0
-        Await client.DownloadFileTaskAsync(New Uri(information.DowloadLink), modPath)
+            Using client As New WebClient
+                AddHandler client.DownloadProgressChanged, AddressOf client_ProgressChanged
+                InfoBar.Text = lg.IBUpdate
+                FlatProgressBar1.Visible = True
+                FlatProgressBar1.Value = 0
+                Await client.DownloadFileTaskAsync(New Uri(information.DowloadLink), modPath)
+            End Using
 
-        If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA") Then
-            InfoBar.Text = lg.IBDelete
-            Await RemoveMod(False)
-        End If
+            If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA") Then
+                InfoBar.Text = lg.IBDelete
+                Await RemoveMod(False)
+            End If
 
-        FlatProgressBar1.Visible = False
-        InfoBar.Text = lg.IBUpdate3
-        Await ExtractAsync(modPath, Path.GetTempPath & "\Launcher LANTETRA\update\mod")
+            FlatProgressBar1.Visible = False
+            InfoBar.Text = lg.IBUpdate3
+            Await ExtractAsync(modPath, Path.GetTempPath & "\Launcher LANTETRA\update\mod")
 
-        InfoBar.Text = lg.IBPatch3
-        My.Computer.FileSystem.CopyDirectory(Path.GetTempPath & "\Launcher LANTETRA\update\mod", information.GameDirectory & "\Mods", True)
-        InfoBar.Text = lg.IBUpdate4
-        InfoBar.RectColor = Color.Green
-        information.VersionClient = information.VersionServer
-        information.Save(InformationFile)
-        Jouer.Text = lg.Jouer
-        FlatToggle5.Checked = File.Exists(ParkingScript())
+            InfoBar.Text = lg.IBPatch3
+            My.Computer.FileSystem.CopyDirectory(Path.GetTempPath & "\Launcher LANTETRA\update\mod", information.GameDirectory & "\Mods", True)
+            InfoBar.Text = lg.IBUpdate4
+            InfoBar.RectColor = Color.Green
+            information.VersionClient = information.VersionServer
+            information.Save(InformationFile)
+            Jouer.Text = lg.Jouer
+            FlatToggle5.Checked = File.Exists(ParkingScript())
+        Catch ex As Exception
+            MessageBox.Show(lg.MB12, lg.MB12_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Function
 
     ''' <summary>

@@ -72,7 +72,15 @@ Partial Public Class Form1
 
     Private Async Function UpdateListServeur() As Task
         Dim serveurs As New List(Of Serveur)
-        Dim liste As String = Await New WebClient().DownloadStringTaskAsync("http://downloads.example/launcher/serveurs.txt")
+        Dim liste As String
+        Try
+            Using client As New WebClient
+                liste = Await client.DownloadStringTaskAsync("http://downloads.example/launcher/serveurs.txt")
+            End Using
+        Catch ex As WebException
+            InfoBar.Text = lg.IBErreur
+            Return
+        End Try
         For Each ligne In liste.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
             Dim f As String() = ligne.Split(";"c)
             serveurs.Add(New Serveur With {.CurrentMod = f(0), .ServerName = f(1), .ServerAddr = IPAddress.Parse(f(2)), .ServerPort = f(3), .Nation = f(4), .Player = f(5), .Password = f(6)})

@@ -205,11 +205,11 @@ Public Class Information
     ''' </summary>
     Shared Function load(filename As String) As Information
         'charge les parametres depuis le fichier XML
-        Dim fichierXML As New StreamReader(filename)
-        Dim serialiseur = New XmlSerializer(GetType(Information))
-        Dim obj As Information = DirectCast(serialiseur.Deserialize(fichierXML), Information)
-        fichierXML.Close()
-        Return obj
+        Using fichierXML As New StreamReader(filename)
+            Dim serialiseur = New XmlSerializer(GetType(Information))
+            Dim obj As Information = DirectCast(serialiseur.Deserialize(fichierXML), Information)
+            Return obj
+        End Using
     End Function
 
     ''' <summary>

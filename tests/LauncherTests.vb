@@ -72,8 +72,19 @@ Public Class LauncherTests
                                End Sub
         timer.Start()
         Click(control)
+        WaitFor(Function() seen)
         timer.Dispose()
-        Assert.True(seen)
+    End Sub
+
+    ''' <summary>Runs the action with the web server out of reach.</summary>
+    Private Shared Sub Unreachable(action As Action)
+        Dim proxy As IWebProxy = WebRequest.DefaultWebProxy
+        WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", 1)
+        Try
+            action()
+        Finally
+            WebRequest.DefaultWebProxy = proxy
+        End Try
     End Sub
 
     <Fact>
@@ -93,12 +104,18 @@ Public Class LauncherTests
         Dim config As EmergencyConfiguaration = EmergencyConfiguaration.Load(Path.Combine(Stubs, "game", "em4.cfg"))
         config.Language = "de"
         config.Width = 800
+        Dim culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        config.MinCameraZ = 0.5
         Dim file As String = Path.GetTempFileName()
         config.Save(file)
         Assert.Equal({&HFF, &HFE}, IO.File.ReadAllBytes(file).Take(2).Select(Function(b) CInt(b)))
+        Assert.Contains("""0.5""", IO.File.ReadAllText(file))
         config = EmergencyConfiguaration.Load(file)
         Assert.Equal("de", config.Language)
         Assert.Equal(800, config.Width)
+        Assert.Equal(0.5, config.MinCameraZ)
+        Thread.CurrentThread.CurrentCulture = culture
     End Sub
 
     <Fact>
@@ -115,6 +132,7 @@ Public Class LauncherTests
     Public Sub UpdateIsOfferedThenInstalledByJouer()
         Dim form As Form1 = Open(updateAuto:=True)
         WaitFor(Function() form.Jouer.Text = lg.JouerMAJ AndAlso form.InfoBar.Text = lg.IBMAJ)
+        Unreachable(Sub() ClickToMessageBox(form.Jouer, lg.MB12_2))
         Click(form.Jouer)
         WaitFor(Function() form.Jouer.Text = lg.Jouer)
         Assert.True(File.Exists(Game(form, "Mods", "MOD LANTETRA", "version.txt")))
@@ -137,6 +155,7 @@ Public Class LauncherTests
     Public Sub InstallsTheLiteVersion()
         Dim form As Form1 = Open(updateAuto:=True)
         WaitFor(Function() form.InfoBar.Text = lg.IBMAJ)
+        Unreachable(Sub() ClickToMessageBox(form.FlatButton12, lg.MB12_2))
         Click(form.FlatButton12)
         WaitFor(Function() form.InfoBar.Text = lg.IBLite4)
         Assert.True(File.Exists(Game(form, "Mods", "MOD LANTETRA Lite", "version.txt")))
@@ -145,6 +164,7 @@ Public Class LauncherTests
     <Fact>
     Public Sub InstallsTheFrenchPatchOnce()
         Dim form As Form1 = Open()
+        Unreachable(Sub() ClickToMessageBox(form.FlatButton7, lg.MB10_2))
         Click(form.FlatButton7)
         WaitFor(Function() form.InfoBar.Text = lg.IBPatch4)
         Assert.True(File.Exists(Game(form, "Data", "Lang", "fr", "fr.xml")))
@@ -174,7 +194,8 @@ Public Class LauncherTests
         Click(form.FlatButton6)
         form.RadioButton2.Checked = True
         Dim config As EmergencyConfiguaration = ReadConfig(form)
-        Assert.Equal({1280, 1024, 2, 0, 3000}, {config.Width, config.Heigth, config.Difficulty, config.Reflet, config.MaxCameraZ})
+        Assert.Equal({1280, 1024, 2, 0}, {config.Width, config.Heigth, config.Difficulty, config.Reflet})
+        Assert.Equal(3000, config.MaxCameraZ)
         Assert.Equal({"Testeur", "0"}, {config.PlayerName, config.Shoot})
         Assert.Equal(Information.Zoom.Elevee, Information.load(form.InformationFile).ZoomLevel)
     End Sub
@@ -196,6 +217,10 @@ Public Class LauncherTests
     <Fact>
     Public Sub ListsTheServersAndShowsTheSelectedOne()
         Dim form As Form1 = Open()
+        Unreachable(Sub()
+                        Click(form.FlatButton17)
+                        WaitFor(Function() form.InfoBar.Text = lg.IBErreur)
+                    End Sub)
         Click(form.FlatButton17)
         WaitFor(Function() form.ListBox1.Items.Count = 3)
         form.ListBox1.SelectedIndex = 1
