@@ -64,11 +64,7 @@ Partial Public Class Form1
                 InfoBar.Text = lg.IBPatch4
 
                 emergencyConfiguaration.Language = "fr"
-                Try
-                    emergencyConfiguaration.Save(information.GameDirectory & "\em4.cfg")
-                Catch ex As UnauthorizedAccessException
-                    MessageBox.Show(lg.MB6, lg.MB6_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                End Try
+                SaveConfig()
 
             End If
         Catch ex As Exception

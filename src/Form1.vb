@@ -28,14 +28,9 @@ Partial Public Class Form1
         Else
             emergencyConfiguaration.Fastcopy = 1
         End If
-        Try
-            ' The config file is rewritten on every change. Only an access denial is shown to the
-            ' player; other exceptions propagate.
-            emergencyConfiguaration.Save(information.GameDirectory + "\em4.cfg")
-        Catch e As UnauthorizedAccessException
-            MessageBox.Show(lg.MB6, lg.MB6_2, MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-        End Try
+        ' The config file is rewritten on every change. Only an access denial is shown to the
+        ' player; other exceptions propagate.
+        SaveConfig()
     End Sub
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
         ' SelectedItem is typed Object, so these members are resolved at run time.
