@@ -1,8 +1,5 @@
-Imports System.Security.Cryptography
 Imports System.Net
-Imports System.Net.Sockets
 Imports System.IO
-Imports System.Drawing.Drawing2D
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

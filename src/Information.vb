@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports System.Runtime.CompilerServices
 Imports System.IO
 Imports System.Xml.Serialization
 
