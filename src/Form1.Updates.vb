@@ -5,7 +5,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 #Region "Buttons"
-    Private Async Sub Jouer_Click_1(sender As Object, e As EventArgs) Handles Jouer.Click
+    Private Async Sub Jouer_Click(sender As Object, e As EventArgs) Handles Jouer.Click
         If Jouer.Text = lg.Jouer Then
             If My.Computer.FileSystem.DirectoryExists(information.GameDirectory & "\Mods\MOD LANTETRA") Then
                 Try
