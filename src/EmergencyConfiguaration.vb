@@ -177,11 +177,11 @@ Public Class EmergencyConfiguaration
         End Using
     End Sub
 
-    Public Shared Shadows Function Load(ByVal fileName As String) As EmergencyConfiguaration
+    Public Shared Function Load(ByVal fileName As String) As EmergencyConfiguaration
         Return Load(XDocument.Load(fileName))
     End Function
 
-    Public Shared Shadows Function Load(ByVal document As XDocument) As Object
+    Public Shared Function Load(ByVal document As XDocument) As EmergencyConfiguaration
         Return New EmergencyConfiguaration(document)
     End Function
 

@@ -206,8 +206,7 @@ Public Class Information
         'charge les parametres depuis le fichier XML
         Using fichierXML As New StreamReader(filename)
             Dim serialiseur = New XmlSerializer(GetType(Information))
-            Dim obj As Information = DirectCast(serialiseur.Deserialize(fichierXML), Information)
-            Return obj
+            Return DirectCast(serialiseur.Deserialize(fichierXML), Information)
         End Using
     End Function
 
